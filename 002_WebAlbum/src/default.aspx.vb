@@ -45,7 +45,7 @@ Public Class _default
         mainObj = New clsMain
 
         If System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(mainObj.GetSettings("GUID"), "MD5") <> _
-           Configuration.ConfigurationSettings.AppSettings.Item("RegKey") Then
+           System.Configuration.ConfigurationSettings.AppSettings.Item("RegKey") Then
             PH1.Controls.Add(LoadControl("register.ascx"))
             Exit Sub
         End If
