@@ -6,5 +6,5 @@ site=${1:-$here/002_WebAlbum/src}
 run=$(mktemp -d)
 sed -e "s|SITE|$site|; s/8080/${2:-8080}/; s/9000/${3:-9000}/" "$here/nginx.conf" > "$run/nginx.conf"
 MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$site" /socket=tcp:127.0.0.1:${3:-9000} &
-trap 'kill $!' EXIT INT TERM
+trap 'kill $!; rm -rf "$run"' EXIT INT TERM
 nginx -p "$run" -c "$run/nginx.conf" -g 'daemon off;'

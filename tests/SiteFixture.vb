@@ -73,6 +73,12 @@ Public Class Browser
         Return Read(objClient.GetAsync(strPath).Result)
     End Function
 
+    Public Function LogIn(ByVal strUser As String, ByVal strPassword As String) As Browser
+        Open("host.aspx?show=login")
+        PostBack("txtUserName", strUser, "txtPassword", strPassword, "btnLogin", "Login")
+        Return Me
+    End Function
+
     ' Each field is named by the end of its name, then its value; the hidden fields go back as they came.
     Public Function PostBack(ByVal ParamArray arrFields() As String) As String
         Dim dicForm As New Dictionary(Of String, String)
