@@ -93,6 +93,7 @@ Public Class Browser
 
     ' Chooses a value in a list that posts back when it changes.
     Public Function Change(ByVal strList As String, ByVal strValue As String) As String
+        Assert.Matches("name=""" & Regex.Escape(FieldName(strList)) & """ onchange=""[^""]*__doPostBack", Html)
         Return PostBack("__EVENTTARGET", FieldName(strList), strList, strValue)
     End Function
 

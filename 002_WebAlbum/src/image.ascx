@@ -1,0 +1,2 @@
+<%@ Control AutoEventWireup="false" Inherits="WebAlbum.image" %>
+<asp:Image id="imgPicture" runat="server" />
