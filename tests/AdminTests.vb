@@ -29,6 +29,7 @@ Public Class AdminTests
         Assert.Contains("User added successfully!", AddUser(objAdmin, "anna", "secret", "secret"))
         objAdmin.Open("host.aspx?show=admin")
         Assert.Contains(">anna</option>", objAdmin.Html)
+        Assert.DoesNotContain(Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile("secret", "SHA1"), IO.File.ReadAllText(IO.Path.Combine(objSite.Root, "users.xml")))
 
         Dim objAnna As Browser = New Browser(objSite).LogIn("anna", "secret")
         Assert.Equal(HttpStatusCode.Found, objAnna.Response.StatusCode)

@@ -82,7 +82,7 @@ Public Class admin
 
         dviUsers.RowFilter = "username='" & Replace(CStr(Session("User")), "'", "''") & "'"
         If dviUsers.Count Then
-            dviUsers.Item(0).Item("password") = System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(txtNewPassword.Text, "SHA1")
+            dviUsers.Item(0).Item("password") = functions.HashPassword(txtNewPassword.Text)
         End If
 
         dsUsers.WriteXml(functions.g_strUsersFile, XmlWriteMode.WriteSchema)
@@ -152,7 +152,7 @@ Public Class admin
 
         dviUsers.RowFilter = "username = '" & Replace(ddlUsers.SelectedItem.Value, "'", "''") & "'"
 
-        dviUsers.Delete(0)
+        If dviUsers.Count Then dviUsers.Delete(0)
 
         dsUsers.WriteXml(functions.g_strUsersFile, XmlWriteMode.WriteSchema)
 
