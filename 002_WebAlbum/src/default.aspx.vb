@@ -52,7 +52,7 @@ Public Class _default
 
         If Request.QueryString("show") = "" Then Response.Redirect("default.aspx?show=login")
         If Request.QueryString("show") <> "login" And Request.QueryString("show") <> "logout" Then
-            If IsNothing(Request.Cookies("Login")) Then
+            If CStr(Session("User")) = "" Then
                 Response.Redirect("default.aspx?show=login")
             End If
         End If
@@ -68,7 +68,8 @@ Public Class _default
             Case "logout"
                 PH1.Controls.Add(LoadControl("login.ascx"))
 
-                ' Delete cookies
+                ' Delete cookies and end the login
+                Session.Remove("User")
                 objCookie = Request.Cookies("Login")
                 If Not IsNothing(objCookie) Then
                     objCookie.Expires = Now.AddDays(-1)
@@ -100,7 +101,7 @@ Public Class _default
 
         objTable.Visible = True
 
-        If Request.Cookies("Login").Item("Username").ToString <> "admin" Then
+        If CStr(Session("User")) <> "admin" Then
             objTable.Rows(0).Cells(2).Visible = False
             objTable.Rows(0).Cells(3).Visible = False
         End If
