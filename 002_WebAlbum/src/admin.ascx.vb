@@ -96,10 +96,15 @@ Public Class admin
         Dim dsUsers As New DataSet
         dsUsers.ReadXml(functions.g_strUsersFile)
 
+        If dsUsers.Tables("Users").Select("username='" & Replace(txtUserName.Text, "'", "''") & "'").Length Then
+            lblMsg2.Text = "Username already exists!"
+            Return False
+        End If
+
         Dim drUsers As DataRow
         drUsers = dsUsers.Tables("Users").NewRow
         drUsers("username") = txtUserName.Text
-        drUsers("password") = System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(txtPassword.Text, "SHA1")
+        drUsers("password") = functions.HashPassword(txtPassword.Text)
         dsUsers.Tables("Users").Rows.Add(drUsers)
         dsUsers.WriteXml(functions.g_strUsersFile, XmlWriteMode.WriteSchema)
         dsUsers = Nothing
