@@ -18,7 +18,7 @@ Public Class SiteFixture
         Do Until File.Exists(Path.Combine(strRepo, "start.sh"))
             strRepo = Path.GetDirectoryName(strRepo.TrimEnd("/"c))
         Loop
-        Process.Start("cp", "-r " & Path.Combine(strRepo, "002_WebAlbum/src") & " " & Root).WaitForExit()
+        Process.Start("cp", "-r " & Path.Combine(strRepo, "WebAlbum") & " " & Root).WaitForExit()
         File.Copy(Path.Combine(strRepo, "tests/host.aspx"), Path.Combine(Root, "host.aspx"))
         File.Copy(GetType(SiteFixture).Assembly.Location, Path.Combine(Root, "bin/WebAlbumTests.dll"))
 
