@@ -134,7 +134,7 @@ Public Class album
         InitializeAlbumView()
     End Sub
     Private Sub InitializeAlbumView()
-        Dim intPageIdx As Integer, intColIdx As Integer, intRowIdx As Integer, intStartPicIdx As Integer
+        Dim intPage As Integer, intColIdx As Integer, intRowIdx As Integer
         Dim intPageSize As Integer, intTotalRows As Integer, intTotalCols As Integer, intPicIdx As Integer
         Dim intLoopStartIdx As Integer, intLoopEndIdx As Integer, intTotalFiles As Integer
         Dim strThuPath As String, strImgPath As String
@@ -167,14 +167,14 @@ Public Class album
         Next
 
         intPageSize = CDbl(Me.ddlRows.SelectedItem.Text) * CDbl(Me.ddlColumns.SelectedItem.Text)
-        intStartPicIdx = CType(Me.ddlPage.SelectedItem.Text, Integer)
+        intPage = CType(Me.ddlPage.SelectedItem.Text, Integer)
         intRowIdx = 0
         intColIdx = 0
-        If (intStartPicIdx * intPageSize) <= intTotalFiles Then
-            intLoopStartIdx = ((intStartPicIdx - 1) * intPageSize) + 1
-            intLoopEndIdx = intStartPicIdx * intPageSize
+        If (intPage * intPageSize) <= intTotalFiles Then
+            intLoopStartIdx = ((intPage - 1) * intPageSize) + 1
+            intLoopEndIdx = intPage * intPageSize
         Else
-            intLoopStartIdx = ((intStartPicIdx - 1) * intPageSize) + 1
+            intLoopStartIdx = ((intPage - 1) * intPageSize) + 1
             intLoopEndIdx = intTotalFiles
         End If
 
