@@ -57,11 +57,9 @@ Public Class _default
             End If
         End If
 
-        Dim q As String
         Dim objCookie As HttpCookie
 
-        q = Request.QueryString("show")
-        Select Case q
+        Select Case Request.QueryString("show")
             Case "login"
                 PH1.Controls.Add(LoadControl("login.ascx"))
                 Exit Sub
