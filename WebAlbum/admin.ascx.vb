@@ -82,7 +82,7 @@ Public Class admin
 
         dviUsers.RowFilter = "username='" & Replace(CStr(Session("User")), "'", "''") & "'"
         If dviUsers.Count Then
-            dviUsers.Item(0).Item("password") = functions.HashPassword(txtNewPassword.Text)
+            dviUsers.Item(0).Item("password") = functions.HashPassword(strPasswordIn)
         End If
 
         dsUsers.WriteXml(functions.g_strUsersFile, XmlWriteMode.WriteSchema)
